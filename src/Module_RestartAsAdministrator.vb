@@ -23,6 +23,14 @@ Module Module_RestartAsAdministrator
     Return True
   End Function
 
+  ''' <summary>
+  ''' Restarts as administrator with the action name as argument, when not one already.
+  ''' </summary>
+  Friend Function UacElevation(ByVal actionName As String) As Boolean
+    RestartArguments = actionName
+    Return EnsureAdminPrivileges()
+  End Function
+
   Private Sub Message_NoSupervisor()
     Form1.Label1.Text = vbCrLf + vbCrLf
     Form1.Label1.Text += "The user has not agreed to grant supervisor privileges." + vbCrLf
