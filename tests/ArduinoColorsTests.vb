@@ -1,0 +1,76 @@
+' Every test here works on the modules' shared state (ArduinoPath, Form1), so none runs in parallel.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class ArduinoColorsTests
+
+  Private Const Original As String = "# Arduino IDE theme" + vbLf +
+                                     "console.color = #000000" + vbLf +
+                                     "console.output.color = #eeeeee" + vbLf +
+                                     "console.error.color = #E34C00" + vbLf
+
+  Private Const Patched As String = "# Arduino IDE theme" + vbLf +
+                                    "console.color = #FFFFFF" + vbLf +
+                                    "console.output.color = #000000" + vbLf +
+                                    "console.error.color = #E00000" + vbLf
+
+  ' A temporary Arduino folder holding lib/theme/theme.txt; returns the theme.txt path.
+  Private Shared Function NewThemeTxt(ByRef folder As String) As String
+    folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+    Directory.CreateDirectory(Path.Combine(folder, "lib", "theme"))
+    Dim theme = Path.Combine(folder, "lib", "theme", "theme.txt")
+    File.WriteAllText(theme, Original)
+    Return theme
+  End Function
+
+  <Fact>
+  Public Sub PatchChangesTheConsoleColorsOnce()
+    Dim folder As String = Nothing
+    Dim theme = NewThemeTxt(folder)
+    SearchArduinoPaths.ArduinoPath = folder
+
+    ArduinoColors.PatchTheFile_ThemeTXT()
+    Assert.Equal(Patched, File.ReadAllText(theme))
+    Assert.Equal(Original, File.ReadAllText(theme.Replace("theme.txt", "theme_backup.txt")))
+    Assert.Contains(">>> SUCCESS <<<", Global.IxdeRex.My.MyProject.Forms.Form1.Label1.Text)
+
+    ArduinoColors.PatchTheFile_ThemeTXT()
+    Assert.Equal(Patched, File.ReadAllText(theme))
+    Assert.Contains("probably already been corrected", Global.IxdeRex.My.MyProject.Forms.Form1.Label1.Text)
+  End Sub
+
+  <Fact>
+  Public Sub RestoreTakesTheBackupBack()
+    Dim folder As String = Nothing
+    Dim theme = NewThemeTxt(folder)
+    SearchArduinoPaths.ArduinoPath = folder
+
+    ArduinoColors.RestoreTheFile_ThemeTXT()
+    Assert.Contains("""theme_backup.txt"" file is not found", Global.IxdeRex.My.MyProject.Forms.Form1.Label1.Text)
+
+    File.WriteAllText(theme.Replace("theme.txt", "theme_backup.txt"), Patched)
+    ArduinoColors.RestoreTheFile_ThemeTXT()
+    Assert.Equal(Patched, File.ReadAllText(theme))
+  End Sub
+
+  <Fact>
+  Public Sub CommandLinePatchesThemeTxt()
+    Dim folder As String = Nothing
+    Dim theme = NewThemeTxt(folder)
+    ' The program finds the Arduino folder in the INI file beside it, as a restarted instance does.
+    Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "IxdeRex.exe")
+    File.WriteAllText(Path.Combine(Path.GetDirectoryName(exe), "IxdeRex.ini"), "ArduinoPath=" + folder + vbCrLf)
+
+    Using program = Process.Start(exe, "PatchTheFile_ThemeTXT")
+      Try
+        Dim deadline = DateTime.Now.AddSeconds(60)
+        While Not File.ReadAllText(theme).Contains("#FFFFFF") AndAlso DateTime.Now < deadline
+          Threading.Thread.Sleep(200)
+        End While
+        Assert.Equal(Patched, File.ReadAllText(theme))
+      Finally
+        program.Kill()
+      End Try
+    End Using
+  End Sub
+
+End Class
