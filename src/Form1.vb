@@ -129,21 +129,21 @@ Partial Friend Class Form1
     ' --------------------------------------------------------------------------------------------------
     ' Button Click - Restore the original platform.txt
     ' --------------------------------------------------------------------------------------------------
-    Private Sub btn_RestoreOriginalPlatformTxt_Click(sender As Object, e As EventArgs)
+    Private Sub btn_RestoreOriginalPlatformTxt_Click(sender As Object, e As EventArgs) Handles btn_RestoreOriginalPlatformTxt.Click
         ArduinoPostBuild.RestoreTheFile_PlatformTxt()
     End Sub
 
     ' --------------------------------------------------------------------------------------------------
     ' Button Click - Open the folder containing the platform.txt file
     ' --------------------------------------------------------------------------------------------------
-    Private Sub btn_OpenPlatformFolder_Click(sender As Object, e As EventArgs)
+    Private Sub btn_OpenPlatformFolder_Click(sender As Object, e As EventArgs) Handles btn_OpenPlatformFolder.Click
         ArduinoPostBuild.OpenTheFolderContainingTheFile_PlatformTXT()
     End Sub
 
     ' --------------------------------------------------------------------------------------------------
     ' Button Click - Disconnect ArduHAL
     ' --------------------------------------------------------------------------------------------------
-    Private Sub btn_AddDisconnectArduHAL_Click(sender As Object, e As EventArgs)
+    Private Sub btn_AddDisconnectArduHAL_Click(sender As Object, e As EventArgs) Handles btn_AddDisconnectArduHAL.Click
         ArduinoPostBuild.PatchTheFile_PlatformTxt()
     End Sub
 
