@@ -57,20 +57,8 @@ Public Class ArduinoColorsTests
     Dim folder As String = Nothing
     Dim theme = NewThemeTxt(folder)
     ' The program finds the Arduino folder in the INI file beside it, as a restarted instance does.
-    Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "IxdeRex.exe")
-    File.WriteAllText(Path.Combine(Path.GetDirectoryName(exe), "IxdeRex.ini"), "ArduinoPath=" + folder + vbCrLf)
-
-    Using program = Process.Start(exe, "PatchTheFile_ThemeTXT")
-      Try
-        Dim deadline = DateTime.Now.AddSeconds(60)
-        While Not File.ReadAllText(theme).Contains("#FFFFFF") AndAlso DateTime.Now < deadline
-          Threading.Thread.Sleep(200)
-        End While
-        Assert.Equal(Patched, File.ReadAllText(theme))
-      Finally
-        program.Kill()
-      End Try
-    End Using
+    RunUntil("PatchTheFile_ThemeTXT", folder, folder, Function() File.ReadAllText(theme).Contains("#FFFFFF"))
+    Assert.Equal(Patched, File.ReadAllText(theme))
   End Sub
 
 End Class
