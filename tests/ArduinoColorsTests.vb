@@ -13,19 +13,10 @@ Public Class ArduinoColorsTests
                                     "console.output.color = #000000" + vbLf +
                                     "console.error.color = #E00000" + vbLf
 
-  ' A temporary Arduino folder holding lib/theme/theme.txt; returns the theme.txt path.
-  Private Shared Function NewThemeTxt(ByRef folder As String) As String
-    folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-    Directory.CreateDirectory(Path.Combine(folder, "lib", "theme"))
-    Dim theme = Path.Combine(folder, "lib", "theme", "theme.txt")
-    File.WriteAllText(theme, Original)
-    Return theme
-  End Function
-
   <Fact>
   Public Sub PatchChangesTheConsoleColorsOnce()
-    Dim folder As String = Nothing
-    Dim theme = NewThemeTxt(folder)
+    Dim folder = NewArduinoFolder(Original)
+    Dim theme = Path.Combine(folder, "lib", "theme", "theme.txt")
     SearchArduinoPaths.ArduinoPath = folder
 
     ArduinoColors.PatchTheFile_ThemeTXT()
@@ -40,8 +31,8 @@ Public Class ArduinoColorsTests
 
   <Fact>
   Public Sub RestoreTakesTheBackupBack()
-    Dim folder As String = Nothing
-    Dim theme = NewThemeTxt(folder)
+    Dim folder = NewArduinoFolder(Original)
+    Dim theme = Path.Combine(folder, "lib", "theme", "theme.txt")
     SearchArduinoPaths.ArduinoPath = folder
 
     ArduinoColors.RestoreTheFile_ThemeTXT()
@@ -54,8 +45,8 @@ Public Class ArduinoColorsTests
 
   <Fact>
   Public Sub CommandLinePatchesThemeTxt()
-    Dim folder As String = Nothing
-    Dim theme = NewThemeTxt(folder)
+    Dim folder = NewArduinoFolder(Original)
+    Dim theme = Path.Combine(folder, "lib", "theme", "theme.txt")
     ' The program finds the Arduino folder in the INI file beside it, as a restarted instance does.
     RunUntil("PatchTheFile_ThemeTXT", folder, folder, Function() File.ReadAllText(theme).Contains("#FFFFFF"))
     Assert.Equal(Patched, File.ReadAllText(theme))

@@ -5,12 +5,6 @@ Public Class ArduinoPostBuildTests
                                      "## Compile c files" + vbLf +
                                      "recipe.c.o.pattern=""{compiler.path}{compiler.c.cmd}""" + vbLf
 
-  Private Shared Function NewFolder() As String
-    Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-    Directory.CreateDirectory(folder)
-    Return folder
-  End Function
-
   ' The Boards Manager's folder of a core version under the user folder home.
   Private Shared Function BoardsManagerFolder(home As String, version As String) As String
     Return Path.Combine(home, "AppData", "Local", "Arduino15", "packages", "arduino", "hardware", "avr", version)
@@ -57,9 +51,7 @@ Public Class ArduinoPostBuildTests
     Dim home = NewFolder()
     Dim older = WritePlatformTxt(BoardsManagerFolder(home, "1.8.5"), Original)
     Dim newer = WritePlatformTxt(BoardsManagerFolder(home, "1.8.6"), Original)
-    Dim arduino = NewFolder()
-    Directory.CreateDirectory(Path.Combine(arduino, "lib", "theme"))
-    File.WriteAllText(Path.Combine(arduino, "lib", "theme", "theme.txt"), "")
+    Dim arduino = NewArduinoFolder("")
     Dim ide = WritePlatformTxt(Path.Combine(arduino, "hardware", "arduino", "avr"), Original)
 
     RunUntil("PatchTheFile_PlatformTxt", arduino, home, Function() File.ReadAllText(ide).Contains("postlink"))
