@@ -56,10 +56,8 @@ Module ArduinoColors_ProgramFiles
 
                 Try
 
-                    ' The old file is deleted first because File.Copy without the overwrite flag
-                    ' throws when the target exists.
-                    IO.File.Delete(path + "theme.txt")
-                    IO.File.Copy(path + "theme_bak.txt", path + "theme.txt")
+                    ' With the overwrite flag theme.txt is replaced only once the backup is found.
+                    IO.File.Copy(path + "theme_bak.txt", path + "theme.txt", True)
 
                     ' Drops "\theme" so Explorer opens the parent folder, e.g.
                     ' "...\Arduino\lib\theme\" becomes "...\Arduino\lib\".
@@ -80,9 +78,9 @@ Module ArduinoColors_ProgramFiles
     Public Sub PatchTheFile_ThemeTXT()
 
         Dim p = FilePath()
-        ' A theme.txt found by FilePath is taken as an earlier patch, so the user must confirm
-        ' before it runs again.
-        If p.Length <> 0 Then
+        ' A theme_bak.txt beside the theme.txt found by FilePath marks an earlier patch, so the
+        ' user must confirm before it runs again.
+        If p.Length <> 0 AndAlso IO.File.Exists(p + "theme_bak.txt") Then
             Dim res = MessageBox.Show("The patch to the Arduino Colors was already applied." + vbCrLf + "The patch will be re-applied." + vbCrLf + vbCrLf + "Do you want to continue ?", "IxdeRex", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If res <> DialogResult.Yes Then Return
         End If
@@ -103,12 +101,10 @@ trylist:
                         MessageBox.Show("File theme.txt does not exist", "IxdeRex", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         Exit Sub
                     End If
-                    ' The backup is rebuilt from the current theme.txt on every run, so after a
-                    ' second patch it holds the output of the first patch.
-                    If IO.File.Exists(path + "theme_bak.txt") Then IO.File.Delete(path + "theme_bak.txt")
-                    IO.File.Copy(f, path + "theme_bak.txt")
+                    ' The backup is made only once, so it keeps the unpatched theme.txt and every
+                    ' patch starts from it.
+                    If Not IO.File.Exists(path + "theme_bak.txt") Then IO.File.Copy(f, path + "theme_bak.txt")
                     IO.File.Delete(f)
-                    IO.File.Copy(path + "theme_bak.txt", f)
 
                     ' Lines come from the backup, so the source is not the file being appended to.
                     For Each l In IO.File.ReadAllLines(path + "theme_bak.txt")
