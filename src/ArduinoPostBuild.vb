@@ -52,10 +52,9 @@ Module ArduinoPostBuild_ProgramFiles
 
                 Try
 
-                    ' Deleted first because File.Copy without the overwrite flag throws when the
-                    ' target exists.
-                    IO.File.Delete(path + "platform.txt")
-                    IO.File.Copy(path + "platform_bak.txt", path + "platform.txt")
+                    ' With the overwrite flag platform.txt is replaced only once the backup is
+                    ' found.
+                    IO.File.Copy(path + "platform_bak.txt", path + "platform.txt", True)
 
                     ' "...\hardware\arduino\avr\" becomes "...\hardware\arduino\", the folder that
                     ' is opened.
@@ -76,8 +75,8 @@ Module ArduinoPostBuild_ProgramFiles
     Public Sub PatchTheFile_PlatformTxt()
 
         Dim p = FilePath()
-        ' An existing platform.txt is taken as an earlier patch and needs confirmation.
-        If p.Length <> 0 Then
+        ' A platform_bak.txt beside platform.txt marks an earlier patch and needs confirmation.
+        If p.Length <> 0 AndAlso IO.File.Exists(p + "platform_bak.txt") Then
             Dim res = MessageBox.Show("The patch to the Arduino Colors was already applied." + vbCrLf + "The patch will be re-applied." + vbCrLf + vbCrLf + "Do you want to continue ?", "IxdeRex", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If res <> DialogResult.Yes Then Return
         End If
@@ -97,12 +96,10 @@ trylist:
                         MessageBox.Show("File platform.txt does not exist", "IxdeRex", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         Exit Sub
                     End If
-                    ' The backup is rebuilt from the current file on every run, so re-patching
-                    ' backs up the patched contents.
-                    If IO.File.Exists(path + "platform_bak.txt") Then IO.File.Delete(path + "platform_bak.txt")
-                    IO.File.Copy(f, path + "platform_bak.txt")
+                    ' The backup is made only once, so it keeps the unpatched file and every patch
+                    ' starts from it.
+                    If Not IO.File.Exists(path + "platform_bak.txt") Then IO.File.Copy(f, path + "platform_bak.txt")
                     IO.File.Delete(f)
-                    IO.File.Copy(path + "platform_bak.txt", f)
 
                     For Each l In IO.File.ReadAllLines(path + "platform_bak.txt")
 
