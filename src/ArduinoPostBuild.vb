@@ -201,9 +201,7 @@ Module ArduinoPostBuild
   ''' "".
   ''' </summary>
   Private Function FindFile(ByVal path As String, ByVal filename As String) As String
-    Dim fileArray() As String = New String(0) {}
-    fileArray(0) = filename
-    Dim listFiles As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetFiles(path, FileIO.SearchOption.SearchAllSubDirectories, fileArray)
+    Dim listFiles As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetFiles(path, FileIO.SearchOption.SearchAllSubDirectories, filename)
     If listFiles.Count = 1 Then Return listFiles(0)
     Return ""
   End Function
