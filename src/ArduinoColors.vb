@@ -89,7 +89,6 @@ Module ArduinoColors_ProgramFiles
         If UacElevation("PatchTheFile_ThemeTXT") Then
 
             Dim path As String
-trylist:
             For Each f In m_files
                 path = f.Replace("theme.txt", "")
                 ' A missing installation folder is skipped and the next candidate is tried.

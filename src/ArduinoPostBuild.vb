@@ -85,7 +85,6 @@ Module ArduinoPostBuild_ProgramFiles
         If UacElevation("PatchTheFile_PlatformTxt") Then
 
             Dim path As String
-trylist:
             For Each f In m_files
                 path = f.Replace("platform.txt", "")
                 ' A missing installation folder is skipped and the next candidate is tried.
